@@ -160,5 +160,15 @@ namespace ObvaLin
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(28)]
         public virtual extern void SetOptionSimulate([In] bool bSimulate);
+
+        public virtual extern event IEllemexInFDiscCopyEvents_CopyFinishedEventHandler CopyFinished;
+
+        public virtual extern event IEllemexInFDiscCopyEvents_CopyStateEventHandler CopyState;
+
+        public virtual extern event IEllemexInFDiscCopyEvents_ProgressEventHandler Progress;
+
+        public virtual extern event IEllemexInFDiscCopyEvents_CreateMsgPopUpEventHandler CreateMsgPopUp;
+
+        public virtual extern event IEllemexInFDiscCopyEvents_DestroyMsgPopUpEventHandler DestroyMsgPopUp;
     }
 }

@@ -90,6 +90,13 @@ namespace ObvaLin
         void SetOptionSimulate([In] bool bSimulate);
     }
 
+    [Guid("EE1576AF-93FF-4818-8149-04C54F31A222")]
+    [CoClass(typeof(EllemexInFDiscCopyServerClass))]
+    [ComImport]
+    public interface EllemexInFDiscCopyServer : IEllemexInFDiscCopyServer, IEllemexInFDiscCopyEvents_Event
+    {
+    }
+
     [Guid("DCCDBE80-BB27-4F3E-AB5B-B5D7DCDC0DF8")]
     [TypeLibType(4288)]
     [ComImport]
@@ -108,6 +115,18 @@ namespace ObvaLin
     }
 
     #region _IEllemexInFDiscCopyEvents_Event
+
+    [ComEventInterface(typeof(IEllemexInFDiscCopyEvents), typeof(IEllemexInFDiscCopyEvents_EventProvider))]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
+    [ComVisible(false)]
+    public interface IEllemexInFDiscCopyEvents_Event
+    {
+        event IEllemexInFDiscCopyEvents_CopyFinishedEventHandler CopyFinished;
+        event IEllemexInFDiscCopyEvents_CopyStateEventHandler CopyState;
+        event IEllemexInFDiscCopyEvents_ProgressEventHandler Progress;
+        event IEllemexInFDiscCopyEvents_CreateMsgPopUpEventHandler CreateMsgPopUp;
+        event IEllemexInFDiscCopyEvents_DestroyMsgPopUpEventHandler DestroyMsgPopUp;
+    }
 
     /// <summary>
     /// The handler delegates are kept out of COM; only the sink helper is exposed to the server.
