@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using ObvaLin;
 using Xunit;
 
 namespace ObvaLin.Tests

@@ -15,12 +15,12 @@ namespace Stubs
         /// <summary>
         /// The copy state the server answers while no copy runs.
         /// </summary>
-        public const int IdleState = 0;
+        private const int IdleState = 0;
 
         /// <summary>
         /// CopyFinished's error code when a copy is refused for want of a licence.
         /// </summary>
-        public const uint NotLicensedError = 1;
+        private const uint NotLicensedError = 1;
 
         private const int CONNECT_E_NOCONNECTION = unchecked((int)0x80040200);
 
