@@ -70,7 +70,7 @@ namespace ObvaLin
         /// Called by Dispose: detaches every sink still advised, each with its own cookie, then
         /// releases the connection point and drops it and the list, as removing the last handler does.
         /// </summary>
-        public void Finalize()
+        private void UnadviseAll()
         {
             Monitor.Enter(this);
             try

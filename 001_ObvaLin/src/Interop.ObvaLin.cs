@@ -569,12 +569,11 @@ namespace ObvaLin
         }
 
         /// <summary>
-        /// Meant to detach every remaining sink when the provider is disposed; SuppressFinalize
-        /// then keeps the finalizer from running a second time.
+        /// Detaches every remaining sink when the provider is disposed.
         /// </summary>
         public void Dispose()
         {
-            this.Finalize();
+            this.UnadviseAll();
             GC.SuppressFinalize(this);
         }
     }

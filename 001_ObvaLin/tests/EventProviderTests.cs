@@ -1,4 +1,7 @@
+using System;
 using System.Collections.Generic;
+using System.Reflection;
+using System.Runtime.InteropServices;
 using Xunit;
 
 namespace ObvaLin.Tests
@@ -67,6 +70,23 @@ namespace ObvaLin.Tests
 
             Assert.Equal(0, removedCalls);
             Assert.Equal(1, keptCalls);
+        }
+
+        [Fact]
+        public void DisposedProviderDetachesEverySinkStillAdvised()
+        {
+            EllemexInFDiscCopyServer server = new Stubs.DiscCopyServer();
+            Type providerType = typeof(IEllemexInFDiscCopyEvents_Event).GetCustomAttribute<ComEventInterfaceAttribute>().EventProvider;
+            IEllemexInFDiscCopyEvents_Event provider = (IEllemexInFDiscCopyEvents_Event)Activator.CreateInstance(providerType, BindingFlags.Instance | BindingFlags.Public, null, new object[] { server }, null);
+            int calls = 0;
+            provider.CopyFinished += errorCode => calls++;
+            provider.CopyFinished += errorCode => calls++;
+
+            // Off Windows the release of the connection point after the Unadvise calls throws.
+            Record.Exception(() => ((IDisposable)provider).Dispose());
+            server.StartCopy(true);
+
+            Assert.Equal(0, calls);
         }
     }
 }
