@@ -1,8 +1,6 @@
 using System;
 using System.Collections;
 using System.Runtime.InteropServices;
-using System.Runtime.CompilerServices;
-using System.Security.Permissions;
 using System.Threading;
 
 namespace ObvaLin
