@@ -239,30 +239,9 @@ namespace ObvaLin
         private void Init()
         {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint ppCP = null;
-            // The connection point is looked up by interface ID, so these bytes must stay the GUID
-            // of IEllemexInFDiscCopyEvents as declared above; a mismatch makes FindConnectionPoint
-            // fail and no event can ever be subscribed.
-            Guid riid = new Guid(new byte[]
-            {
-                128,
-                190,
-                205,
-                220,
-                39,
-                187,
-                62,
-                79,
-                171,
-                91,
-                181,
-                215,
-                220,
-                220,
-                13,
-                248
-            });
+            Guid riid = typeof(IEllemexInFDiscCopyEvents).GUID;
             this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
-            this.m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)ppCP;
+            this.m_ConnectionPoint = ppCP;
             // A fresh list on each Init is expected, because the remove_ methods null it when the
             // final sink is unadvised.
             this.m_aEventSinkHelpers = new ArrayList();
