@@ -76,9 +76,9 @@ namespace ObvaLin
             {
                 if (this.m_ConnectionPoint != null)
                 {
-                    foreach (IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper in this.m_aEventSinkHelpers)
+                    foreach (IEllemexInFDiscCopyEvents_SinkHelper sinkHelper in this.m_aEventSinkHelpers)
                     {
-                        this.m_ConnectionPoint.Unadvise(iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie);
+                        this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                     }
                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
                     this.m_ConnectionPoint = null;

@@ -262,14 +262,14 @@ namespace ObvaLin
                 // calls every sink for every event and each sink forwards only the one delegate it
                 // holds. Subscribing the same handler twice yields two sinks and two calls per
                 // event.
-                IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper = new IEllemexInFDiscCopyEvents_SinkHelper();
+                IEllemexInFDiscCopyEvents_SinkHelper sinkHelper = new IEllemexInFDiscCopyEvents_SinkHelper();
                 int dwCookie = 0;
-                this.m_ConnectionPoint.Advise(iEllemexInFDiscCopyEvents_SinkHelper, out dwCookie);
+                this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
                 // The cookie must be kept on the sink, since Unadvise needs exactly this value to
                 // detach it later.
-                iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie = dwCookie;
-                iEllemexInFDiscCopyEvents_SinkHelper.m_CopyFinishedDelegate = value;
-                this.m_aEventSinkHelpers.Add(iEllemexInFDiscCopyEvents_SinkHelper);
+                sinkHelper.m_dwCookie = dwCookie;
+                sinkHelper.m_CopyFinishedDelegate = value;
+                this.m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -291,13 +291,13 @@ namespace ObvaLin
                     int count = this.m_aEventSinkHelpers.Count;
                     for (int i = 0; i < count; i++)
                     {
-                        IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper = (IEllemexInFDiscCopyEvents_SinkHelper)this.m_aEventSinkHelpers[i];
+                        IEllemexInFDiscCopyEvents_SinkHelper sinkHelper = (IEllemexInFDiscCopyEvents_SinkHelper)this.m_aEventSinkHelpers[i];
                         // Sinks registered for other events leave this delegate null, so they are
                         // skipped here and only a matching CopyFinished subscription is detached.
-                        if (iEllemexInFDiscCopyEvents_SinkHelper.m_CopyFinishedDelegate != null && iEllemexInFDiscCopyEvents_SinkHelper.m_CopyFinishedDelegate.Equals(value))
+                        if (sinkHelper.m_CopyFinishedDelegate != null && sinkHelper.m_CopyFinishedDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
-                            this.m_ConnectionPoint.Unadvise(iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie);
+                            this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                             // The count was taken before RemoveAt, so a value of 1 means the list
                             // is now empty; the connection point is then released and set to null
                             // so the next add_ call reconnects through Init.
@@ -329,12 +329,12 @@ namespace ObvaLin
                 {
                     this.Init();
                 }
-                IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper = new IEllemexInFDiscCopyEvents_SinkHelper();
+                IEllemexInFDiscCopyEvents_SinkHelper sinkHelper = new IEllemexInFDiscCopyEvents_SinkHelper();
                 int dwCookie = 0;
-                this.m_ConnectionPoint.Advise(iEllemexInFDiscCopyEvents_SinkHelper, out dwCookie);
-                iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie = dwCookie;
-                iEllemexInFDiscCopyEvents_SinkHelper.m_CopyStateDelegate = value;
-                this.m_aEventSinkHelpers.Add(iEllemexInFDiscCopyEvents_SinkHelper);
+                this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
+                sinkHelper.m_dwCookie = dwCookie;
+                sinkHelper.m_CopyStateDelegate = value;
+                this.m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -352,11 +352,11 @@ namespace ObvaLin
                     int count = this.m_aEventSinkHelpers.Count;
                     for (int i = 0; i < count; i++)
                     {
-                        IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper = (IEllemexInFDiscCopyEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-                        if (iEllemexInFDiscCopyEvents_SinkHelper.m_CopyStateDelegate != null && iEllemexInFDiscCopyEvents_SinkHelper.m_CopyStateDelegate.Equals(value))
+                        IEllemexInFDiscCopyEvents_SinkHelper sinkHelper = (IEllemexInFDiscCopyEvents_SinkHelper)this.m_aEventSinkHelpers[i];
+                        if (sinkHelper.m_CopyStateDelegate != null && sinkHelper.m_CopyStateDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
-                            this.m_ConnectionPoint.Unadvise(iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie);
+                            this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                             if (count == 1)
                             {
                                 Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -383,12 +383,12 @@ namespace ObvaLin
                 {
                     this.Init();
                 }
-                IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper = new IEllemexInFDiscCopyEvents_SinkHelper();
+                IEllemexInFDiscCopyEvents_SinkHelper sinkHelper = new IEllemexInFDiscCopyEvents_SinkHelper();
                 int dwCookie = 0;
-                this.m_ConnectionPoint.Advise(iEllemexInFDiscCopyEvents_SinkHelper, out dwCookie);
-                iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie = dwCookie;
-                iEllemexInFDiscCopyEvents_SinkHelper.m_ProgressDelegate = value;
-                this.m_aEventSinkHelpers.Add(iEllemexInFDiscCopyEvents_SinkHelper);
+                this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
+                sinkHelper.m_dwCookie = dwCookie;
+                sinkHelper.m_ProgressDelegate = value;
+                this.m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -406,11 +406,11 @@ namespace ObvaLin
                     int count = this.m_aEventSinkHelpers.Count;
                     for (int i = 0; i < count; i++)
                     {
-                        IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper = (IEllemexInFDiscCopyEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-                        if (iEllemexInFDiscCopyEvents_SinkHelper.m_ProgressDelegate != null && iEllemexInFDiscCopyEvents_SinkHelper.m_ProgressDelegate.Equals(value))
+                        IEllemexInFDiscCopyEvents_SinkHelper sinkHelper = (IEllemexInFDiscCopyEvents_SinkHelper)this.m_aEventSinkHelpers[i];
+                        if (sinkHelper.m_ProgressDelegate != null && sinkHelper.m_ProgressDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
-                            this.m_ConnectionPoint.Unadvise(iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie);
+                            this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                             if (count == 1)
                             {
                                 Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -437,12 +437,12 @@ namespace ObvaLin
                 {
                     this.Init();
                 }
-                IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper = new IEllemexInFDiscCopyEvents_SinkHelper();
+                IEllemexInFDiscCopyEvents_SinkHelper sinkHelper = new IEllemexInFDiscCopyEvents_SinkHelper();
                 int dwCookie = 0;
-                this.m_ConnectionPoint.Advise(iEllemexInFDiscCopyEvents_SinkHelper, out dwCookie);
-                iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie = dwCookie;
-                iEllemexInFDiscCopyEvents_SinkHelper.m_CreateMsgPopUpDelegate = value;
-                this.m_aEventSinkHelpers.Add(iEllemexInFDiscCopyEvents_SinkHelper);
+                this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
+                sinkHelper.m_dwCookie = dwCookie;
+                sinkHelper.m_CreateMsgPopUpDelegate = value;
+                this.m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -460,11 +460,11 @@ namespace ObvaLin
                     int count = this.m_aEventSinkHelpers.Count;
                     for (int i = 0; i < count; i++)
                     {
-                        IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper = (IEllemexInFDiscCopyEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-                        if (iEllemexInFDiscCopyEvents_SinkHelper.m_CreateMsgPopUpDelegate != null && iEllemexInFDiscCopyEvents_SinkHelper.m_CreateMsgPopUpDelegate.Equals(value))
+                        IEllemexInFDiscCopyEvents_SinkHelper sinkHelper = (IEllemexInFDiscCopyEvents_SinkHelper)this.m_aEventSinkHelpers[i];
+                        if (sinkHelper.m_CreateMsgPopUpDelegate != null && sinkHelper.m_CreateMsgPopUpDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
-                            this.m_ConnectionPoint.Unadvise(iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie);
+                            this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                             if (count == 1)
                             {
                                 Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -491,12 +491,12 @@ namespace ObvaLin
                 {
                     this.Init();
                 }
-                IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper = new IEllemexInFDiscCopyEvents_SinkHelper();
+                IEllemexInFDiscCopyEvents_SinkHelper sinkHelper = new IEllemexInFDiscCopyEvents_SinkHelper();
                 int dwCookie = 0;
-                this.m_ConnectionPoint.Advise(iEllemexInFDiscCopyEvents_SinkHelper, out dwCookie);
-                iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie = dwCookie;
-                iEllemexInFDiscCopyEvents_SinkHelper.m_DestroyMsgPopUpDelegate = value;
-                this.m_aEventSinkHelpers.Add(iEllemexInFDiscCopyEvents_SinkHelper);
+                this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
+                sinkHelper.m_dwCookie = dwCookie;
+                sinkHelper.m_DestroyMsgPopUpDelegate = value;
+                this.m_aEventSinkHelpers.Add(sinkHelper);
             }
             finally
             {
@@ -514,11 +514,11 @@ namespace ObvaLin
                     int count = this.m_aEventSinkHelpers.Count;
                     for (int i = 0; i < count; i++)
                     {
-                        IEllemexInFDiscCopyEvents_SinkHelper iEllemexInFDiscCopyEvents_SinkHelper = (IEllemexInFDiscCopyEvents_SinkHelper)this.m_aEventSinkHelpers[i];
-                        if (iEllemexInFDiscCopyEvents_SinkHelper.m_DestroyMsgPopUpDelegate != null && iEllemexInFDiscCopyEvents_SinkHelper.m_DestroyMsgPopUpDelegate.Equals(value))
+                        IEllemexInFDiscCopyEvents_SinkHelper sinkHelper = (IEllemexInFDiscCopyEvents_SinkHelper)this.m_aEventSinkHelpers[i];
+                        if (sinkHelper.m_DestroyMsgPopUpDelegate != null && sinkHelper.m_DestroyMsgPopUpDelegate.Equals(value))
                         {
                             this.m_aEventSinkHelpers.RemoveAt(i);
-                            this.m_ConnectionPoint.Unadvise(iEllemexInFDiscCopyEvents_SinkHelper.m_dwCookie);
+                            this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                             if (count == 1)
                             {
                                 Marshal.ReleaseComObject(this.m_ConnectionPoint);
